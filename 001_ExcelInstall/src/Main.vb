@@ -7,9 +7,9 @@ Module Main
         Try
             Console.WriteLine("Установка плагина...")
             ' Путь к текущей папке где запущен .exe (Example) 
-            Dim directoryPath_Current As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().CodeBase)
+            Dim directoryPath_Current As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
 
-            ' CodeBase is a file URI, so LocalPath turns it back into a plain folder path that
+            ' Location is a plain path, so the Uri's LocalPath keeps it the plain folder path that
             ' Excel accepts.
             Dim uri As Uri = New Uri(directoryPath_Current)
             Dim directoryPath As String = uri.LocalPath
